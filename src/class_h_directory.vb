@@ -45,7 +45,7 @@ Public Class class_h_directory
 		get_upper_dir = ""
 		Try
 			Dim c_allgemein As New Class_Allgemein
-			If Right(xverz, 1) = "\" Then
+			If Right(xverz, 1) = IO.Path.DirectorySeparatorChar Then
 				' The trailing backslash is dropped first, so "C:\a\b\" and "C:\a\b" give the same
 				' parent.
 				xverz = Left(xverz, Len(xverz) - 1)
@@ -54,9 +54,9 @@ Public Class class_h_directory
 			' A UNC path starts with two backslashes, so the threshold goes up to 3 before a
 			' parent is returned.
 			If Left(xverz, 2) = "\\" Then xstart = 3
-			If c_allgemein.instr_count(xverz, "\") > xstart Then
+			If c_allgemein.instr_count(xverz, IO.Path.DirectorySeparatorChar) > xstart Then
 				' The result keeps its trailing backslash, e.g. "C:\a\b" gives "C:\a\".
-				get_upper_dir = Left(xverz, InStrRev(xverz, "\"))
+				get_upper_dir = Left(xverz, InStrRev(xverz, IO.Path.DirectorySeparatorChar))
 			End If
 		Catch ex As Exception
 			get_upper_dir = ""

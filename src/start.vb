@@ -34,7 +34,6 @@ Public Class start
         If Me.Opacity = 0 Then
             Me.Close()
             Application.Exit()
-            Application.DoEvents()
         End If
     End Sub
 

@@ -1,0 +1,58 @@
+''' <summary>
+''' Helpers of the tests: start_01 in this process with an INI beside processrunas.exe, or the
+''' built program copied with an INI into a folder of its own and started as a user starts it.
+''' </summary>
+Module Helfer
+    Function neuer_ordner() As String
+        neuer_ordner = Path.Combine(Path.GetTempPath(), "processrunas_test_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(neuer_ordner)
+    End Function
+
+    ''' <summary>
+    ''' Writes xini as processrunas.ini beside processrunas.exe, sets the module's state back to its
+    ''' start values (a fresh form, the flags that start_01 only ever sets one way, a new log file)
+    ''' and runs start_01.
+    ''' </summary>
+    Function ini_laden(ByVal xini As String) As Boolean
+        File.WriteAllText(cl_h.programm_verzeichnis() & "processrunas.ini", xini)
+        f.Dispose()
+        f = New start()
+        vRunAsAdmin = True
+        vworkstation_only = True
+        vUAC_disabled = False
+        vIf_Windows_Architecture_32bit = True
+        vIf_Windows_Architecture_64bit = True
+        vIf_Windows_Version_higher = 0
+        vIf_Windows_Version_lower = 0
+        vif_registry_value_lower = False
+        vShowSeconds = 0
+        vlog_file_name = Path.Combine(neuer_ordner(), "processrunas.log")
+        ini_laden = start_01()
+    End Function
+
+    Function log_lesen() As String
+        log_lesen = If(File.Exists(vlog_file_name), File.ReadAllText(vlog_file_name), "")
+    End Function
+
+    ''' <summary>
+    ''' Copies processrunas.exe and its libraries into a new folder with xini as processrunas.ini,
+    ''' runs "mono processrunas.exe xargs" there and waits until it ends. Returns the folder.
+    ''' </summary>
+    Function programm_starten(ByVal xini As String, ByVal xargs As String) As String
+        Dim xordner As String = neuer_ordner()
+        For Each xdatei As String In Directory.GetFiles(cl_h.programm_verzeichnis())
+            Dim xname As String = Path.GetFileName(xdatei)
+            If xname.StartsWith("processrunas.exe") OrElse (xname.StartsWith("System.") AndAlso xname.EndsWith(".dll")) Then
+                File.Copy(xdatei, Path.Combine(xordner, xname))
+            End If
+        Next
+        File.WriteAllText(Path.Combine(xordner, "processrunas.ini"), xini)
+        Dim xinfo As New ProcessStartInfo("mono", "processrunas.exe " & xargs)
+        xinfo.WorkingDirectory = xordner
+        xinfo.UseShellExecute = False
+        Using xp As Process = Process.Start(xinfo)
+            Assert.True(xp.WaitForExit(60000), "processrunas.exe endet nicht.")
+        End Using
+        programm_starten = xordner
+    End Function
+End Module
