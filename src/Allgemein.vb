@@ -227,13 +227,13 @@ Module Allgemein
             ' Entschlüsseln
             If Trim(_credentials_crypt) = "1" Then
                 If vuser <> "" Then
-                    vuser = Class_h.AES_Decrypt(vuser, "<AES_PASSWORD>", "<AES_SALT>", False, 1)
+                    vuser = Class_h.AES_Decrypt(vuser, "Process_RunAs_crypt", "alex", False, 1)
                 End If
                 If vpwd <> "" Then
-                    vpwd = Class_h.AES_Decrypt(vpwd, "<AES_PASSWORD>", "<AES_SALT>", False, 1)
+                    vpwd = Class_h.AES_Decrypt(vpwd, "Process_RunAs_crypt", "alex", False, 1)
                 End If
                 If vdomain <> "" Then
-                    vdomain = Class_h.AES_Decrypt(vdomain, "<AES_PASSWORD>", "<AES_SALT>", False, 1)
+                    vdomain = Class_h.AES_Decrypt(vdomain, "Process_RunAs_crypt", "alex", False, 1)
                 End If
             End If
             '#####################################################

@@ -30,6 +30,24 @@ Module Helfer
         ini_laden = start_01()
     End Function
 
+    ''' <summary>
+    ''' Answers the next message box with xantwort, as the user's click would.
+    ''' </summary>
+    Sub meldung_beantworten(ByVal xantwort As DialogResult)
+        Dim xtimer As New Timer()
+        xtimer.Interval = 100
+        AddHandler xtimer.Tick, Sub()
+                                    For Each xform As Form In Application.OpenForms
+                                        If xform.Modal Then
+                                            xtimer.Dispose()
+                                            xform.DialogResult = xantwort
+                                            Exit For
+                                        End If
+                                    Next
+                                End Sub
+        xtimer.Start()
+    End Sub
+
     Function log_lesen() As String
         log_lesen = If(File.Exists(vlog_file_name), File.ReadAllText(vlog_file_name), "")
     End Function
