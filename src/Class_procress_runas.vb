@@ -546,6 +546,7 @@ gehezu_ende:
                     f.ProgressBar1.Visible = True
 
                     new_thread = New System.Threading.Thread(AddressOf update_progressbar)
+                    new_thread.IsBackground = True
                     new_thread.Start()
                 Catch ex As Exception
                 End Try
