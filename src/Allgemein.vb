@@ -496,10 +496,10 @@ Module Allgemein
             vIf_procress_running_2 = Class_h.ini_einlesen(vini_datei, "If_procress_running_2") 'Programm auf vorhandene
             vIf_procress_not_running_2 = Class_h.ini_einlesen(vini_datei, "If_procress_not_running_2") 'Programm auf vorhandene Prozesse pruefen.
 
-            Dim vext_text_silent_2 As String = Class_h.ini_einlesen(vini_datei, "text_silent")
+            Dim vext_text_silent_2 As String = Class_h.ini_einlesen(vini_datei, "text_silent_2")
             vText_silent_2 = vext_text_silent_2
 
-            Dim vext_text_silent_small_2 As String = Class_h.ini_einlesen(vini_datei, "text_silent_small")
+            Dim vext_text_silent_small_2 As String = Class_h.ini_einlesen(vini_datei, "text_silent_small_2")
             vText_silent_small_2 = vext_text_silent_small_2
         End If
         ' main sets v_db_typ to 0, so only the Case Else path is reached unless that value is

@@ -683,14 +683,12 @@ gehezu_ende:
                         If varguments_2 <> "" Then
                             procWork.StartInfo.Arguments = varguments_2
                         End If
-                        ' Unlike the first program, WorkingDirectory is set here only in the
-                        ' credentials branch.
+                        procWork.StartInfo.WorkingDirectory = vWorkingDirectory_2
                         If vRunAsAdmin Then
                             procWork.StartInfo.UserName = u
                             procWork.StartInfo.Domain = d
                             procWork.StartInfo.Password = LoadSecureString(p)
                             procWork.StartInfo.UseShellExecute = False
-                            procWork.StartInfo.WorkingDirectory = vWorkingDirectory_2
                         End If
                         procWork.Start()
                         Try
