@@ -25,7 +25,7 @@ Public Class Class_h
 	Public Shared Function ini_einlesen(ByVal xdatei As String, ByVal xkey As String) As String
 		ini_einlesen = ""
 		Try
-			For Each xzeile As String In System.IO.File.ReadAllLines(xdatei, System.Text.Encoding.Default)
+			For Each xzeile As String In System.IO.File.ReadAllLines(xdatei)
 				Dim xpos As Integer = InStr(xzeile, "=")
 				If xpos > 0 AndAlso LCase(Trim(Left(xzeile, xpos - 1))) = LCase(xkey) Then
 					ini_einlesen = Mid(xzeile, xpos + 1)

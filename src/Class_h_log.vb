@@ -9,7 +9,7 @@ Public Class Class_h_log
 		Dim xart As String = If(xerror, "Fehler", "Info")
 		If xfile Then
 			Try
-				System.IO.File.AppendAllText(Allgemein.vlog_file_name, Format(Now, "dd.MM.yyyy HH:mm:ss") & vbTab & xart & vbTab & xfunction & vbTab & xparameter & vbTab & xtext & vbNewLine, System.Text.Encoding.Default)
+				System.IO.File.AppendAllText(Allgemein.vlog_file_name, Format(Now, "dd.MM.yyyy HH:mm:ss") & vbTab & xart & vbTab & xfunction & vbTab & xparameter & vbTab & xtext & vbNewLine)
 			Catch ex As Exception
 			End Try
 		End If
