@@ -10,7 +10,7 @@ Module Helfer
 
     ''' <summary>
     ''' Writes xini as processrunas.ini beside processrunas.exe, sets the module's state back to its
-    ''' start values (a fresh form, the flags that start_01 only ever sets one way, a new log file)
+    ''' start values (as main sets them, a fresh form, the flags that start_01 only ever sets one way, a new log file)
     ''' and runs start_01.
     ''' </summary>
     Function ini_laden(ByVal xini As String) As Boolean
@@ -26,6 +26,7 @@ Module Helfer
         vIf_Windows_Version_lower = 0
         vif_registry_value_lower = False
         vShowSeconds = 0
+        vlog_file = True
         vlog_file_name = Path.Combine(neuer_ordner(), "processrunas.log")
         ini_laden = start_01()
     End Function
