@@ -26,9 +26,7 @@ Public Class BedingungenTests
 
     <Fact>
     Sub silent_ends_at_the_first_failed_condition_and_starts_run_programm_after()
-        Dim xnach As String = Path.Combine(neuer_ordner(), "nach.sh")
-        File.WriteAllText(xnach, "#!/bin/sh" & vbLf & "touch " & xnach & ".lief" & vbLf)
-        Process.Start("chmod", "+x " & xnach).WaitForExit()
+        Dim xnach As String = nach_skript()
         Dim xordner As String = programm_starten("programm=/bin/sh" & vbLf & "arguments=-c ""touch lief.txt""" & vbLf &
             "if_not_computername=" & Class_h_environment.computer() & vbLf & "if_username=niemand" & vbLf &
             "run_programm_after=" & xnach, "-silent")
@@ -37,11 +35,7 @@ Public Class BedingungenTests
         Assert.DoesNotContain("niemand", xlog)
         Assert.DoesNotContain("Ende", xlog)
         Assert.False(File.Exists(Path.Combine(xordner, "lief.txt")))
-        For i As Integer = 1 To 50
-            If File.Exists(xnach & ".lief") Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
-        Assert.True(File.Exists(xnach & ".lief"))
+        Assert.True(datei_erscheint(xnach & ".lief"))
     End Sub
 
     <Fact>

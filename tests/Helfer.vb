@@ -49,6 +49,23 @@ Module Helfer
         xtimer.Start()
     End Sub
 
+    ''' <summary>
+    ''' A shell script for run_programm_after; when it runs, it makes the file script & ".lief".
+    ''' </summary>
+    Function nach_skript() As String
+        nach_skript = Path.Combine(neuer_ordner(), "nach.sh")
+        File.WriteAllText(nach_skript, "#!/bin/sh" & vbLf & "touch " & nach_skript & ".lief" & vbLf)
+        Process.Start("chmod", "+x " & nach_skript).WaitForExit()
+    End Function
+
+    Function datei_erscheint(ByVal xdatei As String) As Boolean
+        For i As Integer = 1 To 50
+            If File.Exists(xdatei) Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        datei_erscheint = File.Exists(xdatei)
+    End Function
+
     Function log_lesen() As String
         log_lesen = If(File.Exists(vlog_file_name), File.ReadAllText(vlog_file_name), "")
     End Function
