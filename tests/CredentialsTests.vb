@@ -8,7 +8,7 @@ Public Class CredentialsTests
         f_uc.Domain.Text = "firma"
         f_uc.Username.Text = "admin"
         f_uc.pwd.Text = "ge=heim"
-        meldung_beantworten(DialogResult.OK)
+        dialog_bedienen(Sub(xform) xform.DialogResult = DialogResult.OK)
         f_uc.Button1.PerformClick()
         Dim xzeilen As String = Clipboard.GetText()
         Assert.Contains("credentials_crypt=1", xzeilen)

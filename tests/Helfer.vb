@@ -32,16 +32,16 @@ Module Helfer
     End Function
 
     ''' <summary>
-    ''' Answers the next message box with xantwort, as the user's click would.
+    ''' Does xaktion with the next modal dialog (message box, file dialog), as the user's click would.
     ''' </summary>
-    Sub meldung_beantworten(ByVal xantwort As DialogResult)
+    Sub dialog_bedienen(ByVal xaktion As Action(Of Form))
         Dim xtimer As New Timer()
         xtimer.Interval = 100
         AddHandler xtimer.Tick, Sub()
                                     For Each xform As Form In Application.OpenForms
                                         If xform.Modal Then
                                             xtimer.Dispose()
-                                            xform.DialogResult = xantwort
+                                            xaktion(xform)
                                             Exit For
                                         End If
                                     Next

@@ -53,22 +53,13 @@ Public Class StartTests
         ini_laden("programm=/bin/true")
         start_05()
         f.Show()
-        Dim xtimer As New Timer()
-        xtimer.Interval = 100
-        AddHandler xtimer.Tick, Sub()
-                                    For Each xform As Form In Application.OpenForms
-                                        If xform.Modal Then
-                                            xtimer.Dispose()
-                                            ' As a user does: type the file into "File name:" and press Open.
-                                            For Each xfeld As Control In xform.Controls
-                                                If xfeld.GetType() Is GetType(ComboBox) AndAlso xfeld.Text = "" Then xfeld.Text = xprogramm
-                                            Next
-                                            CType(xform.AcceptButton, Button).PerformClick()
-                                            Exit For
-                                        End If
-                                    Next
-                                End Sub
-        xtimer.Start()
+        ' As a user does: type the file into "File name:" and press Open.
+        dialog_bedienen(Sub(xform)
+                            For Each xfeld As Control In xform.Controls
+                                If xfeld.GetType() Is GetType(ComboBox) AndAlso xfeld.Text = "" Then xfeld.Text = xprogramm
+                            Next
+                            CType(xform.AcceptButton, Button).PerformClick()
+                        End Sub)
         f.Button2.PerformClick()
         Assert.Equal(xprogramm, f.Datei.Text)
     End Sub
