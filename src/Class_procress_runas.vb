@@ -421,8 +421,8 @@ gehezu_ende:
     End Function
 
     ''' <summary>
-    ''' Loops forever on its own thread. It ends only through new_thread.Abort in run_programm, and
-    ''' the resulting exception is swallowed.
+    ''' Loops forever on its own background thread. It ends through new_thread.Abort in run_programm,
+    ''' whose exception is swallowed, or with the program.
     ''' </summary>
     Sub update_progressbar()
         Try
