@@ -1,5 +1,6 @@
 Imports Microsoft.Win32
 
+<Collection("processrunas")>
 Public Class BedingungenTests
     ''' <summary>
     ''' start_01 and start_05 with programm=/bin/true and the lines xini; True when Starten stays enabled.

@@ -1,3 +1,4 @@
+<Collection("processrunas")>
 Public Class CredentialsTests
     <Fact>
     Sub dialog_lines_in_the_ini_give_the_credentials_back_at_start()

@@ -4,14 +4,14 @@
 ''' </summary>
 Module Helfer
     Function neuer_ordner() As String
-        neuer_ordner = Path.Combine(Path.GetTempPath(), "processrunas_test_" & Guid.NewGuid().ToString("N"))
+        neuer_ordner = Path.Combine(Testordner.wurzel, Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(neuer_ordner)
     End Function
 
     ''' <summary>
-    ''' Writes xini as processrunas.ini beside processrunas.exe, sets the module's state back to its
-    ''' start values (as main sets them, a fresh form, the flags that start_01 only ever sets one way, a new log file)
-    ''' and runs start_01.
+    ''' Writes xini as processrunas.ini beside processrunas.exe, sets the module's state back as main
+    ''' sets it (a fresh form, the flags that start_01 only ever sets one way, a new log file) and
+    ''' runs start_01.
     ''' </summary>
     Function ini_laden(ByVal xini As String) As Boolean
         File.WriteAllText(cl_h.programm_verzeichnis() & "processrunas.ini", xini)
@@ -92,3 +92,18 @@ Module Helfer
         programm_starten = xordner
     End Function
 End Module
+
+''' <summary>
+''' All test classes form one collection: they share the module's state and run one after another.
+''' At its end the folders that neuer_ordner made are deleted.
+''' </summary>
+<CollectionDefinition("processrunas")>
+Public Class Testordner
+    Implements ICollectionFixture(Of Testordner), IDisposable
+
+    Public Shared ReadOnly wurzel As String = Path.Combine(Path.GetTempPath(), "processrunas_test_" & Guid.NewGuid().ToString("N"))
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(wurzel, True)
+    End Sub
+End Class

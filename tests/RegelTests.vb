@@ -1,3 +1,4 @@
+<Collection("processrunas")>
 Public Class RegelTests
     <Fact>
     Sub ini_einlesen_takes_the_first_key_without_regard_to_case()

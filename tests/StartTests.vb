@@ -1,5 +1,4 @@
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
+<Collection("processrunas")>
 Public Class StartTests
     <Fact>
     Sub silent_runs_the_program_in_its_working_directory_and_exits()

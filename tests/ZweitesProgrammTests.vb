@@ -1,3 +1,4 @@
+<Collection("processrunas")>
 Public Class ZweitesProgrammTests
     <Fact>
     Sub silent_runs_the_second_program_after_the_first_in_its_own_folder()
