@@ -6,7 +6,7 @@ Namespace OleDb
 		Public Property ConnectionString As String = ""
 
 		Public Sub Open()
-			Throw New NotSupportedException("Kein OLE DB-Provider auf diesem System (" & ConnectionString & ").")
+			Throw New NotSupportedException("Kein OLE DB-Provider auf diesem System.")
 		End Sub
 
 		Public Sub Close()
