@@ -246,11 +246,11 @@ Module Allgemein
             Dim strReadIf_Windows_version_higher As String = Class_h.ini_einlesen(vini_datei, "if_Windows_version_higher")
             If strReadIf_Windows_version_higher <> "" Then
                 Try
-                    ' The dot is turned into a comma because CDbl parses with the current culture.
-                    ' On a comma-decimal system "6.1" becomes "6,1", which gives 6.1. A value that
+                    ' A comma is turned into a dot, which the invariant culture reads as the decimal
+                    ' separator on any system, so "6.1" and "6,1" both give 6.1. A value that
                     ' cannot be parsed leaves 0, the same as an absent key.
-                    strReadIf_Windows_version_higher = Replace(strReadIf_Windows_version_higher, ".", ",")
-                    vIf_Windows_Version_higher = CDbl(strReadIf_Windows_version_higher)
+                    strReadIf_Windows_version_higher = Replace(strReadIf_Windows_version_higher, ",", ".")
+                    vIf_Windows_Version_higher = Double.Parse(strReadIf_Windows_version_higher, Globalization.CultureInfo.InvariantCulture)
                 Catch ex As Exception
                     vIf_Windows_Version_higher = 0
                 End Try
@@ -258,10 +258,9 @@ Module Allgemein
             Dim strReadIf_Windows_version_lower As String = Class_h.ini_einlesen(vini_datei, "if_Windows_version_lower")
             If strReadIf_Windows_version_lower <> "" Then
                 Try
-                    ' Same culture-dependent conversion as for the higher bound, for example
-                    ' "10.0" becomes 10.
-                    strReadIf_Windows_version_lower = Replace(strReadIf_Windows_version_lower, ".", ",")
-                    vIf_Windows_Version_lower = CDbl(strReadIf_Windows_version_lower)
+                    ' Same conversion as for the higher bound, for example "10.0" becomes 10.
+                    strReadIf_Windows_version_lower = Replace(strReadIf_Windows_version_lower, ",", ".")
+                    vIf_Windows_Version_lower = Double.Parse(strReadIf_Windows_version_lower, Globalization.CultureInfo.InvariantCulture)
                 Catch ex As Exception
                     vIf_Windows_Version_lower = 0
                 End Try
@@ -744,11 +743,11 @@ Module Allgemein
         ' The 64-bit overrides must be copied before the registry checks further down, because
         ' those checks read only the generic variables. Each override replaces its generic value
         ' only when it is non-empty, field by field. So a 64-bit path can be combined with a
-        ' generic key and value. Any OSArchitecture result other than exactly "32-Bit" or "64-Bit"
-        ' skips both the bitness check and the overrides.
+        ' generic key and value. Any OSArchitecture result other than "32-Bit" or "64-Bit", case
+        ' ignored, skips both the bitness check and the overrides.
         vOSArchitecture = Class_h_environment.OSArchitecture()
-        Select Case vOSArchitecture
-            Case "32-Bit"
+        Select Case LCase(vOSArchitecture)
+            Case "32-bit"
                 If vIf_Windows_Architecture_32bit = False Then
                     _error_text = "Kann nur auf 32-bit Betriebsystem aufgerufen werden."
                     Call cl_pr.status_fehler_show(_error_text, True)
@@ -766,7 +765,7 @@ Module Allgemein
                         f.Button1.Enabled = False
                     End If
                 End If
-            Case "64-Bit"
+            Case "64-bit"
                 If vIf_Windows_Architecture_64bit = False Then
                     _error_text = "Kann nur auf 64-bit Betriebsystem aufgerufen werden."
                     Call cl_pr.status_fehler_show(_error_text, True)

@@ -129,13 +129,14 @@ Public Class Class_procress_runas
         Dim s2 As String = ""
 
         If vIf_computername <> "" Then
-            ' A trailing ";" makes the last entry match the name + ";" search below. The setting
-            ' itself is changed, so later calls do not append again. Example: "PC1;PC2" becomes
-            ' "PC1;PC2;" and "pc2" matches case-insensitively.
+            ' A trailing ";" makes the last entry match the ";" + name + ";" search below, and the
+            ' leading ";" keeps "C2" from matching inside "PC2". The setting itself is changed, so
+            ' later calls do not append again. Example: "PC1;PC2" becomes "PC1;PC2;" and "pc2"
+            ' matches case-insensitively.
             If Right(vIf_computername, 1) <> ";" Then
                 vIf_computername &= ";"
             End If
-            If InStr(LCase(vIf_computername), LCase(computer() & ";")) = 0 Then
+            If InStr(";" & LCase(vIf_computername), ";" & LCase(computer() & ";")) = 0 Then
                 s2 = "Computer '" & computer() & "' nicht in Liste der Computernamen."
                 status_fehler_show(s2, True)
                 Call write_log(vlog_eventlog, vlog_file, False, False, "check_computername()", "", s2)
@@ -147,7 +148,7 @@ Public Class Class_procress_runas
             If Right(vIf_not_computername, 1) <> ";" Then
                 vIf_not_computername &= ";"
             End If
-            If InStr(LCase(vIf_not_computername), LCase(computer() & ";")) > 0 Then
+            If InStr(";" & LCase(vIf_not_computername), ";" & LCase(computer() & ";")) > 0 Then
                 s2 = "Computer '" & computer() & "' in Liste der gesperrten Computernamen."
                 status_fehler_show(s2, True)
                 Call write_log(vlog_eventlog, vlog_file, False, False, "check_computername()", "", s2)
@@ -219,11 +220,10 @@ Public Class Class_procress_runas
             'Nicht prüfen
         Else
             s = OSVersion()
-            ' The dot is turned into a comma before CDbl, which parses with the current culture.
-            ' Example: "6.1" becomes "6,1" and reads as 6.1 where the comma is the decimal
-            ' separator.
-            s = Replace(s, ".", ",")
-            If CDbl(s) <= vIf_Windows_Version_higher Then
+            ' A comma is turned into a dot, which the invariant culture reads as the decimal
+            ' separator whatever the system's culture. Example: "6.1" and "6,1" both read as 6.1.
+            s = Replace(s, ",", ".")
+            If Double.Parse(s, Globalization.CultureInfo.InvariantCulture) <= vIf_Windows_Version_higher Then
                 s2 = "Windows Version '" & OSVersion() & "' zu niedrig."
                 status_fehler_show(s2, True)
                 Call write_log(vlog_eventlog, vlog_file, False, False, "check_WindowsVersion_higher()", "", s2)
@@ -244,8 +244,8 @@ Public Class Class_procress_runas
             'Nicht prüfen
         Else
             s = OSVersion()
-            s = Replace(s, ".", ",")
-            If CDbl(s) >= vIf_Windows_Version_lower Then
+            s = Replace(s, ",", ".")
+            If Double.Parse(s, Globalization.CultureInfo.InvariantCulture) >= vIf_Windows_Version_lower Then
                 s2 = "Windows Version '" & OSVersion() & "' zu hoch."
                 status_fehler_show(s2, True)
                 Call write_log(vlog_eventlog, vlog_file, False, False, "check_WindowsVersion_lower()", "", s2)

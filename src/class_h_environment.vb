@@ -37,12 +37,12 @@ Public Class Class_h_environment
 		Dim xsysdir As String
 		xWindowsPath = System.Environment.GetEnvironmentVariable("windir")
 		' Allgemein.vOSArchitecture must be filled beforehand, e.g. from OSArchitecture(). Only
-		' the exact strings "32-Bit" and "64-Bit" assign xsysdir. On 64-bit Windows, SysWOW64
-		' holds the 32-bit system files.
-		Select Case Allgemein.vOSArchitecture
-			Case "32-Bit"
+		' "32-Bit" and "64-Bit", in any case ("64-bit" on English Windows), assign xsysdir. On
+		' 64-bit Windows, SysWOW64 holds the 32-bit system files.
+		Select Case LCase(Allgemein.vOSArchitecture)
+			Case "32-bit"
 				xsysdir = xWindowsPath & "\system32"
-			Case "64-Bit"
+			Case "64-bit"
 				xsysdir = xWindowsPath & "\SysWOW64"
 		End Select
 		Return xsysdir

@@ -76,6 +76,15 @@ Public Class BedingungenTests
         Assert.True(bedingung("if_Windows_version_lower=" & (xmajor + 1) & ".0"))
         Assert.False(bedingung("if_Windows_version_lower=" & xversion))
         Assert.Contains("' zu hoch.", log_lesen())
+
+        Dim xkultur As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            Assert.True(bedingung("if_Windows_version_lower=" & (xmajor + 1) & ".0"))
+            Assert.Equal(xmajor + 1, vIf_Windows_Version_lower)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = xkultur
+        End Try
     End Sub
 
     <Fact>

@@ -18,6 +18,12 @@ Public Class RegelTests
     End Sub
 
     <Fact>
+    Sub specialfolder_sysdir_takes_the_architecture_in_any_case()
+        vOSArchitecture = "64-bit"
+        Assert.Equal(Class_h_environment.specialfolder_windir() & "\SysWOW64", Class_h_environment.specialfolder_sysdir())
+    End Sub
+
+    <Fact>
     Sub AES_round_trip_needs_the_same_password_and_salt()
         Dim xcrypt As String = Class_h.AES_Encrypt("geheim", "Passwort", "alex", False, 1)
         Assert.NotEqual("", xcrypt)
