@@ -45,6 +45,7 @@ Public Class Class_h_Form
 			' The Region clips the window to the rounded outline, so the cut-off corners are
 			' neither drawn nor clickable.
 			f.Region = New Region(gp)
+			gp.Dispose()
 			' Pixels painted WhiteSmoke become see-through, which includes the two strips filled
 			' below.
 			f.TransparencyKey = Color.WhiteSmoke
@@ -77,6 +78,8 @@ Public Class Class_h_Form
 			r_Right = New Rectangle(CInt(f.Width - Allgemein.voffset_schatten), Allgemein.voffset_schatten, f.Width, f.Height)
 			gr_Right = New LinearGradientBrush(r_Right, Color.DarkGray, Color.WhiteSmoke, LinearGradientMode.Horizontal)
 			e.Graphics.FillRectangle(Brushes.DarkGray, r_Right)
+			grBrush.Dispose()
+			gr_Right.Dispose()
 		Catch ex As Exception
 		End Try
 	End Sub

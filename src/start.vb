@@ -105,13 +105,13 @@ Public Class start
             If Class_h_Form.isloaded("User_Credentials") = False Then
 
                 f_uc = New User_Credentials
+
+                Dim toolTip1 As New ToolTip
+
+                toolTip1.SetToolTip(f_uc.Domain, "Domain")
+                toolTip1.SetToolTip(f_uc.Username, "Benutzername")
+                toolTip1.SetToolTip(f_uc.pwd, "Kennwort")
             End If
-
-            Dim toolTip1 As New ToolTip
-
-            toolTip1.SetToolTip(f_uc.Domain, "Domain")
-            toolTip1.SetToolTip(f_uc.Username, "Benutzername")
-            toolTip1.SetToolTip(f_uc.pwd, "Kennwort")
 
             f_uc.Show()
         Catch ex As Exception
