@@ -220,9 +220,8 @@ Public Class Class_procress_runas
             'Nicht prüfen
         Else
             s = OSVersion()
-            ' A comma is turned into a dot, which the invariant culture reads as the decimal
-            ' separator whatever the system's culture. Example: "6.1" and "6,1" both read as 6.1.
-            s = Replace(s, ",", ".")
+            ' OSVersion joins major and minor with a dot, which the invariant culture reads as the
+            ' decimal separator whatever the system's culture. Example: "6.1" reads as 6.1.
             If Double.Parse(s, Globalization.CultureInfo.InvariantCulture) <= vIf_Windows_Version_higher Then
                 s2 = "Windows Version '" & OSVersion() & "' zu niedrig."
                 status_fehler_show(s2, True)
@@ -244,7 +243,6 @@ Public Class Class_procress_runas
             'Nicht prüfen
         Else
             s = OSVersion()
-            s = Replace(s, ",", ".")
             If Double.Parse(s, Globalization.CultureInfo.InvariantCulture) >= vIf_Windows_Version_lower Then
                 s2 = "Windows Version '" & OSVersion() & "' zu hoch."
                 status_fehler_show(s2, True)
