@@ -30,10 +30,10 @@ Public Class Class_h_Form
 
 			Dim gp As GraphicsPath = New GraphicsPath
 			e.Graphics.SmoothingMode = SmoothingMode.HighQuality
-			Dim h As Integer = CInt(f.Height)
-			Dim w As Integer = CInt(f.Width)
+			Dim h As Integer = f.Height
+			Dim w As Integer = f.Width
 			' Each corner arc is drawn in a d×d square, e.g. r = 10 gives 20×20 squares.
-			Dim d As Integer = CInt(r * 2)
+			Dim d As Integer = r * 2
 			gp.AddLine(r, 0, w - r, 0)
 			gp.AddArc(w - d, 0, d, d, 270, 90)
 			gp.AddLine(w, r, w, h - r)
@@ -56,13 +56,13 @@ Public Class Class_h_Form
 			'=================================================================== 
 			'Schatten an den Rändern
 			'unten
-			tmp = New Rectangle(0, CInt(f.Height - Allgemein.voffset_schatten), Allgemein.voffset_schatten, f.Height)
+			tmp = New Rectangle(0, f.Height - Allgemein.voffset_schatten, Allgemein.voffset_schatten, f.Height)
 			' This strip sits at the left of the bottom edge, voffset_schatten wide. It is left
 			' transparent so the shadow looks offset.
 			e.Graphics.FillRectangle(Brushes.WhiteSmoke, tmp)
 
 			'rechts
-			tmp = New Rectangle(CInt(f.Width - Allgemein.voffset_schatten), 0, f.Width, Allgemein.voffset_schatten)
+			tmp = New Rectangle(f.Width - Allgemein.voffset_schatten, 0, f.Width, Allgemein.voffset_schatten)
 			e.Graphics.FillRectangle(Brushes.WhiteSmoke, tmp)
 
 			'=================================================================== 
@@ -71,11 +71,11 @@ Public Class Class_h_Form
 			Dim r_Right As Rectangle
 			' The shadow starts voffset_schatten in from the left. Painting it after the
 			' WhiteSmoke strips keeps any overlap gray.
-			r_Bottom = New Rectangle(Allgemein.voffset_schatten, CInt(f.Height - Allgemein.voffset_schatten), f.Width, f.Height)
+			r_Bottom = New Rectangle(Allgemein.voffset_schatten, f.Height - Allgemein.voffset_schatten, f.Width, f.Height)
 			grBrush = New LinearGradientBrush(r_Bottom, Color.DarkGray, Color.WhiteSmoke, LinearGradientMode.Vertical)
 			e.Graphics.FillRectangle(Brushes.DarkGray, r_Bottom)
 			' The right shadow starts voffset_schatten down, matching the bottom offset.
-			r_Right = New Rectangle(CInt(f.Width - Allgemein.voffset_schatten), Allgemein.voffset_schatten, f.Width, f.Height)
+			r_Right = New Rectangle(f.Width - Allgemein.voffset_schatten, Allgemein.voffset_schatten, f.Width, f.Height)
 			gr_Right = New LinearGradientBrush(r_Right, Color.DarkGray, Color.WhiteSmoke, LinearGradientMode.Horizontal)
 			e.Graphics.FillRectangle(Brushes.DarkGray, r_Right)
 			grBrush.Dispose()
