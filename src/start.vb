@@ -16,9 +16,6 @@ Public Class start
     Private Sub Timer_start_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer_start.Tick
         Me.Opacity = Me.Opacity + 0.05
 
-        Dim clas_process_runas As New Class_procress_runas
-
-
         If Me.Opacity = 1 Then
             Timer_start.Enabled = False
 
@@ -50,7 +47,6 @@ Public Class start
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Dim oFileDialog As OpenFileDialog
-        Dim sFile As String
         Dim vfirstinitialDirectory As String = ""
         ' An invalid path makes GetDirectoryName throw. The error is swallowed and the dialog
         ' opens in the current directory.
@@ -79,9 +75,7 @@ Public Class start
 
 
         If oFileDialog.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-            sFile = oFileDialog.FileName
-
-            Datei.Text = sFile
+            Datei.Text = oFileDialog.FileName
             Try
 
             Catch ex As Exception
