@@ -203,10 +203,10 @@ Module Allgemein
         ' never off.
         If My.Application.CommandLineArgs.Count > 0 Then
             For i As Integer = 0 To My.Application.CommandLineArgs.Count - 1
-                If InStr(My.Application.CommandLineArgs.Item(i).ToString(), "silent") > 0 Then
+                If InStr(My.Application.CommandLineArgs.Item(i), "silent") > 0 Then
                     vsilent = True
                     Exit For
-                ElseIf InStr(My.Application.CommandLineArgs.Item(i).ToString(), "-s") > 0 Then
+                ElseIf InStr(My.Application.CommandLineArgs.Item(i), "-s") > 0 Then
                     vsilent = True
                     Exit For
                 End If
@@ -366,13 +366,11 @@ Module Allgemein
             vIf_procress_running = Class_h.ini_einlesen(vini_datei, "If_procress_running") 'Programm auf vorhandene
             vIf_procress_not_running = Class_h.ini_einlesen(vini_datei, "If_procress_not_running") 'Programm auf vorhandene Prozesse pruefen.
 
-            vrun_programm_after = (Class_h.ini_einlesen(vini_datei, "run_programm_after"))
+            vrun_programm_after = Class_h.ini_einlesen(vini_datei, "run_programm_after")
 
-            Dim vext_text_silent As String = Class_h.ini_einlesen(vini_datei, "text_silent")
-            f.text_silent.Text = vext_text_silent
+            f.text_silent.Text = Class_h.ini_einlesen(vini_datei, "text_silent")
 
-            Dim vext_text_silent_small As String = Class_h.ini_einlesen(vini_datei, "text_silent_small")
-            f.text_silent_small.Text = vext_text_silent_small
+            f.text_silent_small.Text = Class_h.ini_einlesen(vini_datei, "text_silent_small")
 
             ' An INI Logfile replaces the default path built in main. This must happen before the
             ' first write_log call below, so that every entry goes to the same file.
@@ -495,11 +493,9 @@ Module Allgemein
             vIf_procress_running_2 = Class_h.ini_einlesen(vini_datei, "If_procress_running_2") 'Programm auf vorhandene
             vIf_procress_not_running_2 = Class_h.ini_einlesen(vini_datei, "If_procress_not_running_2") 'Programm auf vorhandene Prozesse pruefen.
 
-            Dim vext_text_silent_2 As String = Class_h.ini_einlesen(vini_datei, "text_silent_2")
-            vText_silent_2 = vext_text_silent_2
+            vText_silent_2 = Class_h.ini_einlesen(vini_datei, "text_silent_2")
 
-            Dim vext_text_silent_small_2 As String = Class_h.ini_einlesen(vini_datei, "text_silent_small_2")
-            vText_silent_small_2 = vext_text_silent_small_2
+            vText_silent_small_2 = Class_h.ini_einlesen(vini_datei, "text_silent_small_2")
         End If
         ' main sets v_db_typ to 0, so only the Case Else path is reached unless that value is
         ' changed before this point.
@@ -886,13 +882,9 @@ Module Allgemein
                 f.Button1.Enabled = False
             End If
         End If
-        Dim _ok_check As Boolean
-
         ' The exact-version, lower-bound and upper-bound checks are evaluated one after another,
         ' and any of them can block the start.
-        _ok_check = cl_pr.check_WindowsVersion()
-
-        If _ok_check = False Then
+        If cl_pr.check_WindowsVersion() = False Then
             If vsilent Then
                 Exit Function
             End If
