@@ -440,13 +440,6 @@ gehezu_ende:
         Call status_show("", False)
         Call status_fehler_show("", True)
 
-        Dim u As String
-        u = vuser
-        Dim p As String
-        p = vpwd
-        Dim d As String
-        d = vdomain
-
         Dim windir As String
         windir = specialfolder_windir()
         Dim sysdir As String
@@ -561,9 +554,9 @@ gehezu_ende:
                     ' Starting under other credentials needs UseShellExecute False, because
                     ' Process.Start does not accept a user name together with shell execution.
                     If vRunAsAdmin Then
-                        procWork.StartInfo.UserName = u
-                        procWork.StartInfo.Domain = d
-                        procWork.StartInfo.Password = LoadSecureString(p)
+                        procWork.StartInfo.UserName = vuser
+                        procWork.StartInfo.Domain = vdomain
+                        procWork.StartInfo.Password = LoadSecureString(vpwd)
                         procWork.StartInfo.UseShellExecute = False
                     End If
                     Try
@@ -683,9 +676,9 @@ gehezu_ende:
                         End If
                         procWork.StartInfo.WorkingDirectory = vWorkingDirectory_2
                         If vRunAsAdmin Then
-                            procWork.StartInfo.UserName = u
-                            procWork.StartInfo.Domain = d
-                            procWork.StartInfo.Password = LoadSecureString(p)
+                            procWork.StartInfo.UserName = vuser
+                            procWork.StartInfo.Domain = vdomain
+                            procWork.StartInfo.Password = LoadSecureString(vpwd)
                             procWork.StartInfo.UseShellExecute = False
                         End If
                         procWork.Start()
