@@ -14,21 +14,18 @@ Public Class Class_h_environment
 '============================================================================================================================================================
 'specielfolder_temp
     Public Shared Function specialfolder_temp() As String
-        Dim xPath As String = System.IO.Path.GetTempPath()
-        Return xPath
+        Return System.IO.Path.GetTempPath()
     End Function
 '============================================================================================================================================================
 'specielfolder_system32
     Public Shared Function specialfolder_system32() As String
-        Dim xPath As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.System)
-        Return xPath
+        Return System.Environment.GetFolderPath(System.Environment.SpecialFolder.System)
     End Function
 '============================================================================================================================================================
 'specielfolder_userprofile
     Public Shared Function specialfolder_userprofile() As String
         ' GetEnvironmentVariable returns Nothing when the variable is not set.
-        Dim xPath As String = System.Environment.GetEnvironmentVariable("userprofile")
-        Return xPath
+        Return System.Environment.GetEnvironmentVariable("userprofile")
     End Function
 '============================================================================================================================================================
 'specielfolder_sysdir
@@ -50,24 +47,18 @@ Public Class Class_h_environment
 '============================================================================================================================================================
 'specielfolder_windir
 	Public Shared Function specialfolder_windir() As String
-		Dim xWindowsPath As String
-		xWindowsPath = System.Environment.GetEnvironmentVariable("windir")
-		Return xWindowsPath
+		Return System.Environment.GetEnvironmentVariable("windir")
 	End Function
 '============================================================================================================================================================
 'specialfolder_ProgramFiles_x86
 	Public Shared Function specialfolder_ProgramFiles_x86() As String
-		Dim xPath As String
 		' This variable exists only on 64-bit Windows, so 32-bit systems get Nothing.
-		xPath = System.Environment.GetEnvironmentVariable("ProgramFiles(x86)")
-		Return xPath
+		Return System.Environment.GetEnvironmentVariable("ProgramFiles(x86)")
 	End Function
 '============================================================================================================================================================
 'specialfolder_ProgamFiles
  	Public Shared Function specialfolder_ProgramFiles() As String
-		Dim xPath As String
-		xPath = System.Environment.GetEnvironmentVariable("ProgramFiles")
-		Return xPath
+		Return System.Environment.GetEnvironmentVariable("ProgramFiles")
 	End Function
 '============================================================================================================================================================
 'User
